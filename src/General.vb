@@ -116,6 +116,7 @@ Module General
             MsgBox("Please set up program options, including the log folder.", MsgBoxStyle.Critical, sysvars.APP_NAME)
             ' Shown modally, so the user finishes the options before the check below runs.
             OptionsForm.ShowDialog()
+            strLogFileFolder = My.Settings.LogFileFolderV2
         End If
 
         ' An empty or absent folder returns False and leaves the Logs settings unchanged.
@@ -135,6 +136,15 @@ Module General
 
         SetLogFile = bOK
 
+    End Function
+
+
+    ''' <summary>
+    ''' The Favourites panel's form: LogFileName without its ".log", so the panel writes to the same
+    ''' log as the commands.
+    ''' </summary>
+    Function SetLogFile(LogFileName As String, e As AuthorIT.Extensibility.AuthoritEventArgs) As Boolean
+        Return SetLogFile(LogFileName & ".log")
     End Function
 
 

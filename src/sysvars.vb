@@ -9,6 +9,10 @@ Module sysvars
     Public APP_NAME = "Author-it Extras Plug-in - Reuse"
     Public APP_SHORT_NAME = "aitextrapi_reuse"
     Public COPYRIGHT_MESSAGE = ""
+    ''' <summary>
+    ''' How often the Favourites panel refreshes its session token.
+    ''' </summary>
+    Public RefreshTokenRateInMilliSeconds = 60000
 
     ''' <summary>
     ''' Resets favourites and the favourites window defaults (kept on top, 420x420 at 0,0). Save
