@@ -11,8 +11,10 @@ Public Module TestLibrary
     ''' <summary>
     ''' Writes a small library (topics 101 and 102, the AutoEmbedTopics variable, styles) with the
     ''' objects, variables and assignments given as JSON list items, and returns its path.
+    ''' AutoEmbedVariable replaces the AutoEmbedTopics variable ("" leaves it out).
     ''' </summary>
-    Public Function WriteLibrary(Optional ByVal Objects As String = "", Optional ByVal Variables As String = "", Optional ByVal Assignments As String = "") As String
+    Public Function WriteLibrary(Optional ByVal Objects As String = "", Optional ByVal Variables As String = "", Optional ByVal Assignments As String = "",
+                                 Optional ByVal AutoEmbedVariable As String = "{'VariableId':1,'Name':'AutoEmbedTopics','VariableType':'Text'}") As String
         Dim Folder = IO.Path.Combine(IO.Path.GetTempPath(), "reuse-tests-" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(Folder)
         Dim Path = IO.Path.Combine(Folder, "library.json")
@@ -21,10 +23,40 @@ Public Module TestLibrary
             "'CharacterStyles':[{'Id':11,'Description':'Code'}],'DefaultParagraphStyle':1," &
             "'Objects':[{'ObjectId':101,'ObjectType':'Topic','Description':'First','Text':'<Text><p id=\""2\"">First text</p></Text>'}," &
             "{'ObjectId':102,'ObjectType':'Topic','Description':'Second','Text':'<Text><p id=\""1\"">Second text</p></Text>'}" & If(Objects = "", "", "," & Objects) & "]," &
-            "'Variables':[{'VariableId':1,'Name':'AutoEmbedTopics','VariableType':'Text'}" & If(Variables = "", "", "," & Variables) & "]," &
+            "'Variables':[" & String.Join(",", {AutoEmbedVariable, Variables}.Where(Function(v) v <> "")) & "]," &
             "'Assignments':[" & Assignments & "]}"
         IO.File.WriteAllText(Path, Json.Replace("'", """"))
         Return Path
+    End Function
+
+    ''' <summary>
+    ''' A topic as a JSON list item for WriteLibrary. Text is the topic's XML as the plug-in writes
+    ''' it, with double quotes and no apostrophes.
+    ''' </summary>
+    Public Function TopicJson(ByVal Id As Integer, ByVal Description As String, ByVal Text As String, Optional ByVal VariantParentId As Integer = 0) As String
+        Return "{'ObjectId':" & Id & ",'ObjectType':'Topic','Description':'" & Description & "','VariantParentId':" & VariantParentId &
+            ",'Text':'" & Text.Replace("""", "\""") & "'}"
+    End Function
+
+    ''' <summary>
+    ''' The topic's AutoEmbedTopics list (variable 1) as a JSON list item for WriteLibrary.
+    ''' </summary>
+    Public Function AutoEmbedJson(ByVal ObjectId As Integer, ByVal Value As String) As String
+        Return "{'VariableId':1,'ObjectId':" & ObjectId & ",'Value':'" & Value & "'}"
+    End Function
+
+    ''' <summary>
+    ''' A service of a session logged in to the library, as the command hands on after its checks.
+    ''' </summary>
+    Public Function Service(Of T As {Services.ServiceBase, New})(ByVal Path As String) As T
+        Return LoggedIn(Path).GetServiceInstance(Of T)()
+    End Function
+
+    ''' <summary>
+    ''' The topic's text as the library file holds it now.
+    ''' </summary>
+    Public Function StoredText(ByVal Path As String, ByVal Id As Integer) As String
+        Return Service(Of Services.Topic)(Path).GetTopicTextXml(Id)
     End Function
 
     Public Function Configs(ByVal Path As String) As LibraryConfigurationList
@@ -89,9 +121,23 @@ Public MustInherit Class PluginTest
 
     Protected Sub New()
         IO.Directory.CreateDirectory(LogFolder)
-        aitextraspi_reuse.My.MySettings.Default.LogFileFolderV2 = LogFolder
         Logs.DEBUG_LEVEL = 1
         General.ProgressForm = New frmProgress
+        PointLog()
+    End Sub
+
+    Private Sub PointLog()
+        aitextraspi_reuse.My.MySettings.Default.LogFileFolderV2 = LogFolder
         General.SetLogFile("aitextrapi_reuse.log")
     End Sub
+
+    ''' <summary>
+    ''' The plug-in, for the methods its commands call after their checks. Its constructor renames
+    ''' the log and may reload the settings, so the log is pointed back at the scratch folder.
+    ''' </summary>
+    Protected Function NewPlugin() As aitextrapi_reuse
+        Dim Plugin As New aitextrapi_reuse(New AitApplicationProxy())
+        PointLog()
+        Return Plugin
+    End Function
 End Class
