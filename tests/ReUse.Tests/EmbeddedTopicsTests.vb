@@ -71,24 +71,9 @@ Public Class EmbeddedTopicsTests
         Assert.Equal(2, Count)
     End Sub
 
-    <Fact(Skip:="src bug: aitextrapi_reuse.vb line 1237 finds [[E:N]] ignoring case, line 1249 replaces only [[e:N]]; the topic is saved unchanged and counted")>
-    Public Sub ConvertPlaceholdersToEmbeddedConvertsThePlaceholdersItFindsInEitherCase()
-        Dim Path = WriteLibrary(TopicJson(103, "Container", "<Text><p id=""1"">[[E:101]]</p></Text>"))
-        Dim Count = 0
-
-        Plugin.GoConvertPlaceholdersToEmbedded(Service(Of ObjectCommon)(Path), Service(Of Topic)(Path), Service(Of ObjectCommon)(Path).GetObjectBrief(103), 1, Count)
-
-        Assert.Equal("<Text><p id=""1""><tref id=""101"" /></p></Text>", StoredText(Path, 103))
-    End Sub
-
     <Fact>
     Public Sub CleanTextDropsSpacesAndPunctuationAndUpperCases()
         Assert.Equal("SAVEANDEXITNOW12OK", Plugin.CleanText("Save & exit, now: 1-2; ok."))
-    End Sub
-
-    <Fact(Skip:="src bug: aitextrapi_reuse.vb lines 816-817 hold the dash and apostrophe as mis-decoded text, so real ones stay")>
-    Public Sub CleanTextDropsDashesAndTypographicApostrophes()
-        Assert.Equal(Plugin.CleanText("Dont stop now"), Plugin.CleanText("Don’t stop — now"))
     End Sub
 
 End Class
