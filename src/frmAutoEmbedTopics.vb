@@ -77,7 +77,7 @@ Public Class frmAutoEmbedTopics
             MsgBox("Style must be specified.", MsgBoxStyle.Exclamation, My.Application.Info.Title)
             Exit Function
         End If
-        If cmbUseStyle.Text = "" Then 'error checking
+        If chkAppendTopicID.Checked And cmbAppendStyle.Text = "" Then 'error checking
             MsgBox("Append Topic ID Style must be specified.", MsgBoxStyle.Exclamation, My.Application.Info.Title)
             Exit Function
         End If

@@ -37,6 +37,27 @@ Public Class ReUseTopicsTests
     End Sub
 
     <Fact>
+    Public Sub ReUseOptionsNeedTheAppendStyleOnlyWhileAppendTopicCodeIsTicked()
+        Dim Form As New frmAutoEmbedTopics With {.FormParaStyles = New Dictionary(Of Integer, String), .FormCharStyles = New Dictionary(Of Integer, String)}
+        GetStyles(Service(Of Style)(WriteLibrary()), Form.FormParaStyles, Form.FormCharStyles, False)
+        Dim Go = Function(AppendTopicID As Boolean)
+                     Form.cmbUseStyle.SelectedValue = 2
+                     Form.chkAppendTopicID.Checked = AppendTopicID
+                     Form.cmbAppendStyle.SelectedIndex = -1
+                     Return Answering(Sub() Form.btnOK.PerformClick(), Reply(DialogResult.OK), Reply(DialogResult.No))
+                 End Function
+        Try
+            Form.Show()
+
+            Assert.EndsWith("Append Topic ID Style must be specified.", Assert.Single(Go(True)))
+            Assert.NotEqual(DialogResult.OK, Form.DialogResult)
+            Assert.EndsWith("ALL TOPIC TEXT WILL BE OVERWRITTEN.", Assert.Single(Go(False)))
+        Finally
+            Form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ApplyReUseTopicsRebuildsTheContainerTextFromItsList()
         Dim Path = WriteLibrary(Container, "", AutoEmbedJson(103, "E101,P102"))
         Dim Context = LoggedIn(Path)

@@ -81,7 +81,7 @@ Public Module TestLibrary
     ''' <summary>
     ''' Answers the dialogs that open while Action runs, in order: each answer is called with the
     ''' open modal form (a message box or one of the plug-in's dialogs) and closes it. Returns the
-    ''' titles and texts of the forms answered.
+    ''' titles and texts of the forms answered, a message box's message last.
     ''' </summary>
     Public Function Answering(ByVal Action As Action, ParamArray Answers As Action(Of Form)()) As List(Of String)
         Dim Seen As New List(Of String)
@@ -90,7 +90,10 @@ Public Module TestLibrary
         AddHandler Ticker.Tick, Sub()
                                     Dim Dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
                                     If Dialog Is Nothing Then Return
-                                    Seen.Add(Dialog.Text & ": " & String.Join(" ", Dialog.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                    ' Mono's message box keeps its text in a private field; its controls are the buttons.
+                                    Dim Message = Dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                    Seen.Add(Dialog.Text & ": " & String.Join(" ", Dialog.Controls.Cast(Of Control)().Select(Function(c) c.Text)) &
+                                             If(Message Is Nothing, "", " " & CStr(Message.GetValue(Dialog))))
                                     If Pending.Count > 0 Then
                                         Pending.Dequeue()(Dialog)
                                     Else
