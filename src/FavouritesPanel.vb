@@ -40,7 +40,7 @@ Public Class FavouritesPanel
     Private ListUpdated As Boolean
 
     ''' <summary>
-    ''' Filled by loading and importing; saves build their list from the tree instead.
+    ''' Filled by loading and importing; each save builds the list from the tree and keeps it here.
     ''' </summary>
     Private ObjectList As New List(Of AitObjects)
 
@@ -420,6 +420,7 @@ Public Class FavouritesPanel
             Else
                 Me.FavouritesLibraryData.Add(LibraryName, ObjectList)
             End If
+            Me.ObjectList = ObjectList
 
             DataItems = JsonConvert.SerializeObject(Me.FavouritesLibraryData, Formatting.Indented)
 
@@ -681,11 +682,11 @@ Public Class FavouritesPanel
         Me.ListHasBeenUpdated()
 
         Try
-            Logs.WriteLogDebug(2, "Attempting to delete folder: " & Me.treAitObjects.SelectedNode.Text)
             ThisNode = Me.treAitObjects.SelectedNode
             If ThisNode Is Nothing Then
                 Exit Sub
             End If
+            Logs.WriteLogDebug(2, "Attempting to delete folder: " & Me.treAitObjects.SelectedNode.Text)
             'If the selected node has children, make sure the user wants to delete the node
             If Me.treAitObjects.SelectedNode.Nodes.Count > 0 Then
                 If MsgBox("The folder is not empty. Do you want to delete the folder and its conents?", MsgBoxStyle.YesNo, sysvars.APP_NAME) = MsgBoxResult.No Then

@@ -45,7 +45,8 @@ Public Module ReUse
             ' so they fail validation as non-numeric.
             Dim arrTopics() As String = Split(EmbedTopicStrings, ",")
             ' EmbedTopicStrings is ByRef and is rebuilt below with valid IDs only, without action
-            ' codes. If an exception occurs it holds only the entries processed so far.
+            ' codes. If an exception occurs it holds only the entries processed so far, and the
+            ' exception is passed on rather than a partial list returned.
             EmbedTopicStrings = ""
 
             For Each ThisTopic In arrTopics
@@ -104,6 +105,7 @@ Public Module ReUse
 
         Catch ex As Exception
             Logs.WriteLogDebug(1, "Error: " & ex.Message)
+            Throw
         End Try
 
         Return TheseTopics
@@ -311,9 +313,9 @@ Public Module ReUse
             ' Assumes the text starts with one opening p tag and ends with "</p>". It drops
             ' everything through the first ">" and the last four characters. Example: "<p
             ' id="5">Hello</p>" gives "Hello". Inner paragraph tags of a multi-paragraph topic
-            ' remain.
+            ' remain. A lone self-closed empty paragraph, such as "<p id="5" />", gives "".
             sXml = Mid(sXml, InStr(sXml, ">", CompareMethod.Text) + 1)
-            sXml = Mid(sXml, 1, Len(sXml) - 4)
+            sXml = Mid(sXml, 1, Math.Max(Len(sXml) - 4, 0))
         End If
 
         Logs.WriteLogDebug(5, "Without P tags: " & sXml)
@@ -403,10 +405,11 @@ Public Module ReUse
 
         'Go through array looking for topics being replaced
         For NextIndex = StringArray.Count - 1 To 0 Step -1
-            ThisString = StringArray(NextIndex)
+            ' Spaces around an entry, as after the commas in "E1, P2", are dropped.
+            ThisString = Trim(StringArray(NextIndex))
             ' Code keeps the leading action letter, or "" when the entry starts with a digit, so a
             ' replacement keeps its action. Example: "P2" with the pair 2,9 becomes "P9".
-            Code = ThisString.Substring(0, 1)
+            Code = Left(ThisString, 1)
             If IsNumeric(Code) Then
                 Code = ""
             End If

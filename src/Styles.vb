@@ -131,16 +131,16 @@ Module Styles
 
 
                             If Not PrevNode Is Nothing Then
-                                ' Unwrapping rebuilds the literal <cs id="X">inner</cs> string and
-                                ' replaces it inside the parent's InnerXml. Only a cs serialized
-                                ' in exactly that form is hit. Every identical occurrence in that
-                                ' parent is unwrapped at once.
+                                ' Unwrapping replaces the cs element's own markup (its OuterXml)
+                                ' inside the parent's InnerXml with its inner XML, so an empty cs
+                                ' or one with more attributes is hit too. Every identical
+                                ' occurrence in that parent is unwrapped at once.
                                 strCharStyleText = TextNode.InnerXml
                                 WriteLogDebug(2, "Char Style Text: " & strCharStyleText)
                                 WriteLogDebug(2, "PrevNode - PrevNode.InnerXML: " & PrevNode.InnerXml)
 
                                 Dim strFindReplace As String
-                                strFindReplace = "<cs id=""" & FindStyle & """>" & strCharStyleText & "</cs>"
+                                strFindReplace = TextNode.OuterXml
                                 WriteLogDebug(2, "Replace Match: '" & strFindReplace & "'")
 
                                 Dim strReplaceText As String
@@ -158,10 +158,9 @@ Module Styles
                                 WriteLogDebug(2, "ERROR: PrevNode is NOTHING")
                             End If
                         Else
-                            ' The first attribute is overwritten, so id must be at index 0. For
-                            ' PARA with an empty ReplaceStyle, the id becomes "" and the element
-                            ' stays in place.
-                            TextNode.Attributes.Item(0).Value = ReplaceStyle
+                            ' The id attribute is overwritten, wherever it stands. For PARA with an
+                            ' empty ReplaceStyle, the id becomes "" and the element stays in place.
+                            TextNode.Attributes("id").Value = ReplaceStyle
                             ReplaceCount = ReplaceCount + 1
                         End If
 

@@ -1242,11 +1242,11 @@ Public Class aitextrapi_reuse
                 ' here, and the Catch shows the error and leaves the whole topic unsaved.
                 EmbeddedTopic = Match.Groups(1).Value
                 WriteLogDebug(2, "    Embedded Topic: " & EmbeddedTopic)
-                ' The placeholder is rebuilt from the plain constants and replaced everywhere in
-                ' the text, so "[[e:42]]" becomes <tref id="42" />. When an ID appears more than
-                ' once, all its copies go on its first match, and later matches find nothing left
-                ' to replace.
-                TopicText = TopicText.Replace(EMBED_PLACEHOLDER_STRAT & EmbeddedTopic & EMBED_PLACEHOLDER_END, "<tref id=""" & EmbeddedTopic & """ />")
+                ' The matched placeholder, in whatever case, is replaced everywhere in the text,
+                ' so "[[e:42]]" becomes <tref id="42" />. When the same placeholder appears more
+                ' than once, all its copies go on its first match, and later matches find nothing
+                ' left to replace.
+                TopicText = TopicText.Replace(Match.Value, "<tref id=""" & EmbeddedTopic & """ />")
                 OldTopicHasEmbedTopic = True
 
             Next
@@ -1703,6 +1703,8 @@ Public Class aitextrapi_reuse
                             oTopicService.Update(oTopic)
                             oTopicObjBrief.Description = TopicText
                             oObjectService.UpdateObjectBrief(oTopicObjBrief)
+                            ' Only rows whose topic was saved are counted.
+                            CountTopics = CountTopics + 1
                         Catch ex As Exception
                             WriteLogDebug(1, "ERROR: Could not update topic: " & TopicID)
                         End Try
@@ -1711,9 +1713,6 @@ Public Class aitextrapi_reuse
                     Else
                         WriteLogDebug(1, "WARNING: Invalid line: " & row)
                     End If
-                    ' This count rises for every row, whatever its outcome, including blank and
-                    ' rejected lines.
-                    CountTopics = CountTopics + 1
                 Next
                 WriteLogDebug(1, "Number of topics updated: " & CountTopics)
             Else
@@ -1845,6 +1844,8 @@ Public Class aitextrapi_reuse
                                     ' The log line carries no timestamp, just status, a tab and
                                     ' the ID.
                                     WriteLogNoTime("Link Updated" & vbTab & HyperlinkID)
+                                    ' Only links that were saved are counted.
+                                    CountTopics = CountTopics + 1
                                 End If
                             Else
                                 WriteLogNoTime("Link Not Updated" & vbTab & HyperlinkID)
@@ -1856,8 +1857,6 @@ Public Class aitextrapi_reuse
                     Else
                         WriteLogDebug(1, "WARNING: Invalid line: " & row)
                     End If
-                    ' This count rises for every row, whatever its outcome.
-                    CountTopics = CountTopics + 1
                 Next
                 WriteLogDebug(1, "Number of topics updated: " & CountTopics)
             Else

@@ -35,8 +35,9 @@ Public Class frmEmbedTopics
     Public Username As String
     Public Password As String
     ''' <summary>
-    ''' Set by ListHasBeenUpdated, which add, move and delete call. Sorting rebuilds the view from
-    ''' EmbedTopicsList, so it would drop any such change made in the view.
+    ''' Set by ListHasBeenUpdated, which add, move, delete and the Embed and Paste menu items call.
+    ''' Sorting rebuilds the view from EmbedTopicsList, so it would drop any such change made in
+    ''' the view.
     ''' </summary>
     Private ListUpdated As Boolean                          'Has the list of topics been updated? If so, we can't sort.
     'list view columns
@@ -514,12 +515,14 @@ Public Class frmEmbedTopics
     End Sub
     Private Sub EmbedToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles EmbedToolStripMenuItem.Click
         'Sets the selected topics to be embedded
+        ListHasBeenUpdated()
         For Each item As ListViewItem In lstviewTopics.SelectedItems
             item.SubItems.Item(1).Text = "Embed"
         Next
     End Sub
     Private Sub PasteAsToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles PasteAsToolStripMenuItem.Click
         'Sets the selected topics to be pasted as text
+        ListHasBeenUpdated()
         For Each item As ListViewItem In lstviewTopics.SelectedItems
             ' btnOK_Click saves any text other than "Embed" as P, so "Paste" is stored as P.
             item.SubItems.Item(1).Text = "Paste"

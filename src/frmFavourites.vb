@@ -466,8 +466,8 @@ Public Class frmFavourites
         ListHasBeenUpdated()
 
         Try
-            WriteLogDebug(2, "Attempting to delete folder: " & treAitObjects.SelectedNode.Text)
             If treAitObjects.SelectedNode Is Nothing Then Return
+            WriteLogDebug(2, "Attempting to delete folder: " & treAitObjects.SelectedNode.Text)
 
             If treAitObjects.SelectedNode.Nodes.Count > 0 Then
                 MsgBox("The Folder must be empty before you can delete it.", MsgBoxStyle.OkOnly, APP_NAME)

@@ -16,6 +16,22 @@ Public Class LogTests
     End Sub
 
     <Fact>
+    Public Sub SetLogFileAsksForTheOptionsWhenTheLogFolderIsMissingAndUsesTheFolderChosen()
+        aitextraspi_reuse.My.MySettings.Default.LogFileFolderV2 = IO.Path.Combine(LogFolder, "missing")
+        Dim Result As Boolean
+
+        Dim Seen = Answering(Sub() Result = General.SetLogFile("first.log"), Reply(DialogResult.OK),
+                             Sub(f)
+                                 DirectCast(f, dlgOptions).txtLogFolder.Text = LogFolder
+                                 DirectCast(f, dlgOptions).OK_Button.PerformClick()
+                             End Sub)
+
+        Assert.EndsWith("Please set up program options, including the log folder.", Seen(0))
+        Assert.True(Result)
+        Assert.Equal(LogFolder, Logs.LogDir)
+    End Sub
+
+    <Fact>
     Public Sub ErrorAndWarningCountsCountMessagesByTheirPrefix()
         Logs.ErrorCount = 0
         Logs.WarningCount = 0

@@ -24,12 +24,18 @@ Public Class ReUseTopicsTests
             .AutoEmbedTopicsForm = New frmAutoEmbedTopics()}
         Try
             Form.Show()
+            Form.lstviewTopics.Items(0).Selected = True
+            Form.EmbedToolStripMenuItem.PerformClick()
+            ' A changed action, like an added row, stops the sort, which would rebuild the rows.
+            Assert.EndsWith("You can only sort an unmodified list. Close and re-open this window.",
+                            Assert.Single(Answering(Sub() Form.SortAlphabeticallyToolStripMenuItem.PerformClick(), Reply(DialogResult.OK))))
+            Form.lstviewTopics.SelectedItems.Clear()
             Form.txtTopicsToEmbed.Text = "101,P102"
             Form.btnAdd.PerformClick()
             Form.chkUpdateNow.Checked = False
             Form.btnOK.PerformClick()
 
-            Assert.Equal("P102,E101,E102", Service(Of Variable)(Path).GetAssignment(103, 1).Value)
+            Assert.Equal("E102,E101,E102", Service(Of Variable)(Path).GetAssignment(103, 1).Value)
             Assert.Equal("<Text><p id=""1"">Old text</p></Text>", StoredText(Path, 103))
         Finally
             Form.Dispose()
@@ -107,6 +113,10 @@ Public Class ReUseTopicsTests
 
         Assert.True(ReplaceReuseTopics("E104", Pairs, NewValue))
         Assert.Equal("", NewValue)
+
+        ' Spaces after the commas, as ExtractTopics reads them.
+        Assert.True(ReplaceReuseTopics("E101, P102, 104", Pairs, NewValue))
+        Assert.Equal("E105,P109", NewValue)
     End Sub
 
     <Fact>
@@ -142,7 +152,7 @@ Public Class ReUseTopicsTests
     <Fact>
     Public Sub GetEmbedTopicsXMLTakesParagraphStylesFromTheReUsedTopics()
         Dim Path = WriteLibrary(TopicJson(104, "Two paras", "<Text><p id=""1"">A</p><p id=""2"">B</p></Text>") & "," &
-                                TopicJson(105, "Empty", "<Text />"))
+                                TopicJson(105, "Empty", "<Text />") & "," & TopicJson(106, "Empty para", "<Text><p id=""2"" /></Text>"))
         Dim Topics = Service(Of Topic)(Path)
         Dim Build = Function(Codes As String, SepParas As Boolean)
                         Dim List = ExtractTopics(Service(Of ObjectCommon)(Path), Codes, True, New List(Of String))
@@ -158,6 +168,8 @@ Public Class ReUseTopicsTests
         Assert.Equal("<Text><p id=""1""><tref id=""101"" />A</p><p id=""2"">BSecond text</p></Text>", Build("E101,P104,P102", False))
         ' ...or, with nothing pasted, the last embedded topic's style.
         Assert.Equal("<Text><p id=""2""><tref id=""102"" /><tref id=""101"" /></p></Text>", Build("E102,E101", False))
+        ' A pasted topic whose only paragraph is empty adds no text.
+        Assert.Equal("<Text><p id=""2""><tref id=""101"" /></p></Text>", Build("E101,P106", False))
     End Sub
 
 End Class

@@ -15,4 +15,16 @@ Public Class TopicTextTests
         Assert.False(Updated)
     End Sub
 
+    <Fact>
+    Public Sub FindAndReplaceStylesRenamesAParagraphStyleWhoseIdIsNotItsFirstAttribute()
+        Dim Output As String = Nothing
+        Dim Found As Boolean
+        Dim Count As Integer
+
+        Styles.FindAndReplaceStyles(True, "<Text><p class=""x"" id=""2"">A</p><p id=""2"">B</p></Text>", Output, "PARA", "2", False, "1", "", False, False, Found, Count)
+
+        Assert.Equal("<Text><p class=""x"" id=""1"">A</p><p id=""1"">B</p></Text>", Output)
+        Assert.Equal(2, Count)
+    End Sub
+
 End Class
