@@ -11,18 +11,16 @@ Public Class frmInsertFavourite
 
     Private Sub btnInsertAsText_Click(sender As System.Object, e As System.EventArgs) Handles btnInsertAsText.Click
         Dim popupText As New AuthorIT.Extensibility.TextInsertArgs()
-        Dim bool As Boolean
-        bool = True
 
         Try
-            Logs.WriteLogDebug(1, "Inserting object into topic: 1505")
+            Logs.WriteLogDebug(1, "Inserting object into topic: " & TopicObjectIDToInsert)
             Logs.WriteLogDebug(1, "Pasting topic as text using pop up window method: " & TopicObjectIDToInsert)
 
             popupText.InsertParagraph = False
             popupText.ObjectID = TopicObjectIDToInsert
             popupText.ObjectType = AuthorIT.Extensibility.AitObjectType.TopicNode
 
-            popupText.TopicPaste = bool
+            popupText.TopicPaste = True
             popupText.SelectionBehaviour = SelectionBehaviour.SelectionAfterInserted
 
             ' If this throws, the catch only logs it, so the dialog stays open for another try or
