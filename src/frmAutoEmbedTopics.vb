@@ -86,14 +86,13 @@ Public Class frmAutoEmbedTopics
         If MsgBox("Process topics and embed topics? ALL TOPIC TEXT WILL BE OVERWRITTEN.", MsgBoxStyle.Exclamation _
                                     Or MsgBoxStyle.YesNo, sysvars.APP_NAME) = MsgBoxResult.Yes Then
             bOK = True
-            bOK = True
         End If
 
         ValidateForm = bOK
 
     End Function
 
-    Private Sub frmStylesReplace_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAutoEmbedTopics_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '-------------------------------------------------------------------------------
         'PURPOSE:       Initialises form on load.
         'HISTORY:	    2013.02.13  Created
