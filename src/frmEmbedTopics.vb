@@ -249,17 +249,13 @@ Public Class frmEmbedTopics
     ''' Moves an item in the embed list up
     ''' </summary>
     Private Sub btnUp_Click(sender As System.Object, e As System.EventArgs) Handles btnUp.Click
-        Dim mylist As ListView = lstviewTopics
-        MoveItemsInListView(mylist, True)
-        lstviewTopics = mylist
+        MoveItemsInListView(lstviewTopics, True)
     End Sub
     ''' <summary>
     ''' Moves an item in the embed list down
     ''' </summary>
     Private Sub btnDown_Click(sender As System.Object, e As System.EventArgs) Handles btnDown.Click
-        Dim mylist As ListView = lstviewTopics
-        MoveItemsInListView(mylist, False)
-        lstviewTopics = mylist
+        MoveItemsInListView(lstviewTopics, False)
     End Sub
     ''' <summary>
     ''' Moves list items up/down within a list view control.
@@ -312,8 +308,8 @@ Public Class frmEmbedTopics
                     ' row 0.
                     lvwListView.Items.Insert(lngCurrentRow - 1, objListViewItemClone)
                 Else
-                    ' r+1 is at most the shrunken Count here, because the edge check ruled out the
-                    ' last row.
+                    ' lngCurrentRow + 1 is at most the shrunken Count here, because the edge check ruled
+                    ' out the last row.
                     lvwListView.Items.Insert(lngCurrentRow + 1, objListViewItemClone)
                 End If
                 'Show the item as selected
@@ -380,18 +376,18 @@ Public Class frmEmbedTopics
             For Each myitem As ListViewItem In lstviewTopics.Items
                 Dim strAction As String
                 ' Any action text other than "Embed" is saved as P.
-                If myitem.SubItems.Item(1).Text = "Embed" Then
+                If myitem.SubItems.Item(LSTTOPICS_COL_ACTION).Text = "Embed" Then
                     strAction = "E"
                 Else
                     strAction = "P"
                 End If
-                WriteLogDebug(5, "Saving item..." & myitem.SubItems.Item(3).Text)
+                WriteLogDebug(5, "Saving item..." & myitem.SubItems.Item(LSTTOPICS_COL_ID).Text)
                 If myEmbedList = "" Then
                     ' The stored format is the action letter followed by the ID, comma separated,
                     ' as in "E12,P34". An empty list stores an empty string.
-                    myEmbedList = strAction & myitem.SubItems.Item(3).Text
+                    myEmbedList = strAction & myitem.SubItems.Item(LSTTOPICS_COL_ID).Text
                 Else
-                    myEmbedList = myEmbedList & "," & strAction & myitem.SubItems.Item(3).Text
+                    myEmbedList = myEmbedList & "," & strAction & myitem.SubItems.Item(LSTTOPICS_COL_ID).Text
                 End If
             Next
             'Update the variable
@@ -517,7 +513,7 @@ Public Class frmEmbedTopics
         'Sets the selected topics to be embedded
         ListHasBeenUpdated()
         For Each item As ListViewItem In lstviewTopics.SelectedItems
-            item.SubItems.Item(1).Text = "Embed"
+            item.SubItems.Item(LSTTOPICS_COL_ACTION).Text = "Embed"
         Next
     End Sub
     Private Sub PasteAsToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles PasteAsToolStripMenuItem.Click
@@ -525,7 +521,7 @@ Public Class frmEmbedTopics
         ListHasBeenUpdated()
         For Each item As ListViewItem In lstviewTopics.SelectedItems
             ' btnOK_Click saves any text other than "Embed" as P, so "Paste" is stored as P.
-            item.SubItems.Item(1).Text = "Paste"
+            item.SubItems.Item(LSTTOPICS_COL_ACTION).Text = "Paste"
         Next
 
     End Sub
