@@ -303,7 +303,7 @@ Public Class FavouritesPanel
             End If
 
         Catch ex As Exception
-            MsgBox("Error loading favourites. ", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, sysvars.APP_NAME)
+            MsgBox("Error loading favourites. ", MsgBoxStyle.OkOnly, sysvars.APP_NAME)
             Logs.WriteLogDebugWithException(1, "Error loading favourites. " & ex.Message, ex)
         End Try
     End Sub
@@ -372,7 +372,7 @@ Public Class FavouritesPanel
             End If
 
         Catch ex As Exception
-            MsgBox("Error loading favourites. ", MsgBoxStyle.OkOnly + MsgBoxStyle.OkOnly, sysvars.APP_NAME)
+            MsgBox("Error loading favourites. ", MsgBoxStyle.OkOnly, sysvars.APP_NAME)
             Logs.WriteLogDebugWithException(1, "Error loading favourites. " & ex.Message, ex)
         End Try
     End Sub
@@ -395,14 +395,12 @@ Public Class FavouritesPanel
             ' attaches an item only to a folder already added. Only two levels are walked: folders
             ' at the top, items directly under them.
             For Each ThisNode In Me.treAitObjects.Nodes
-                ThisAitObject = New AitObjects
                 ThisAitObject = ThisNode.Tag
                 ' Expansion state is saved per folder and restored on the next load.
                 ThisAitObject.FolderOpen = ThisNode.IsExpanded
                 Logs.WriteLogDebug(5, "Saving item..." & ThisAitObject.Description)
                 ObjectList.Add(ThisAitObject)
                 For Each ThisSubNode In ThisNode.Nodes
-                    ThisAitSubObject = New AitObjects
                     ThisAitSubObject = ThisSubNode.Tag
                     ' An item's folder is taken from its current parent node. This records moves
                     ' between folders and replaces the provisional FolderID set in AddItem.
@@ -487,11 +485,11 @@ Public Class FavouritesPanel
     '	Purpose: Populates the tree with the objects in the favourites
     Private Sub PopulateTreeViewWithObjects(ByRef ObjectList As List(Of AitObjects))
         Dim ThisAitObject As AitObjects
-        Dim ParentNode As TreeNode
+        Dim ThisTreeNode As TreeNode
         Me.treAitObjects.Nodes.Clear()
         For Each ThisAitObject In ObjectList
-            ParentNode = New TreeNode
-            With ParentNode
+            ThisTreeNode = New TreeNode
+            With ThisTreeNode
                 ' The icon index is the ObjectType value, so the image list filled by
                 ' SetupObjectIcons has to follow the enum's order.
                 .ImageIndex = ThisAitObject.ObjectType
@@ -503,11 +501,11 @@ Public Class FavouritesPanel
             ' tree whose ObjectID equals its FolderID. An item whose folder comes later in the
             ' list, or does not exist, is not shown, and so is left out of the next save.
             If ThisAitObject.ObjectType = AitextrasObjectType.ObjectType.Folder Then
-                Me.treAitObjects.Nodes.Add(ParentNode)
+                Me.treAitObjects.Nodes.Add(ThisTreeNode)
             Else
                 For Each FolderNode As TreeNode In Me.treAitObjects.Nodes
                     If CType(FolderNode.Tag, AitObjects).ObjectID = ThisAitObject.FolderID Then
-                        FolderNode.Nodes.Add(ParentNode)
+                        FolderNode.Nodes.Add(ThisTreeNode)
                     End If
                 Next
             End If
@@ -528,12 +526,12 @@ Public Class FavouritesPanel
     '
     '	Purpose: High level call for adding a Favourite to a list
     Private Sub AddItem()
-        Dim AitObjects As New List(Of AitObjects)
+        Dim ExtractedObjects As New List(Of AitObjects)
         Dim ThisAitObject As AitObjects
-        Dim ExtractCommand As String
+        Dim InvalidObject As String
         Dim InvalidObjects As New List(Of String)
 
-        Dim i As Integer = 1
+        Dim PreviousFolderID As Integer = 1
 
         ' Check if the trial is exceeded. If so, do not allow any more objects to be added.
         If Me.IsTrial And Me.treAitObjects.Nodes.Count > (TRIAL_LIMIT - 1) Then
@@ -548,29 +546,28 @@ Public Class FavouritesPanel
         End If
         'only single selections are allowed
         If Me.treAitObjects.SelectedNode Is Nothing Then
-            ' i is only provisional, as SaveItemsToStorage resets every item's FolderID from the
-            ' folder node it ends up under.
-            i = CType(Me.treAitObjects.TopNode.Tag, AitObjects).ObjectID
+            ' PreviousFolderID is only provisional, as SaveItemsToStorage resets every item's
+            ' FolderID from the folder node it ends up under.
+            PreviousFolderID = CType(Me.treAitObjects.TopNode.Tag, AitObjects).ObjectID
         Else
-            i = CType(Me.treAitObjects.SelectedNode.Tag, AitObjects).ObjectID
+            PreviousFolderID = CType(Me.treAitObjects.SelectedNode.Tag, AitObjects).ObjectID
         End If
 
-        AitObjects = ExtractValidObjectsCodesFromCommaSeparatdString(Me.txtTopicsToEmbed.Text, False, InvalidObjects)
-        For Each ThisAitObject In AitObjects
+        ExtractedObjects = ExtractValidObjectsCodesFromCommaSeparatdString(Me.txtTopicsToEmbed.Text, False, InvalidObjects)
+        For Each ThisAitObject In ExtractedObjects
 
-            ThisAitObject.FolderID = i
-            Dim ParentNode As New TreeNode
+            ThisAitObject.FolderID = PreviousFolderID
             Logs.WriteLogDebug(1, "Inserting in folder: " & ThisAitObject.FolderID)
             AddItemToTree(ThisAitObject)
         Next
         ' Afterwards the box holds only the rejected entries, comma-separated, so the writer can
         ' correct them. Input "123, abc" with only abc rejected leaves "abc".
         Me.txtTopicsToEmbed.Text = ""
-        For Each ExtractCommand In InvalidObjects
+        For Each InvalidObject In InvalidObjects
             If Me.txtTopicsToEmbed.Text = "" Then
-                Me.txtTopicsToEmbed.Text = ExtractCommand
+                Me.txtTopicsToEmbed.Text = InvalidObject
             Else
-                Me.txtTopicsToEmbed.Text = Me.txtTopicsToEmbed.Text & "," & ExtractCommand
+                Me.txtTopicsToEmbed.Text = Me.txtTopicsToEmbed.Text & "," & InvalidObject
             End If
         Next
         SaveItemsToStorage()
@@ -586,9 +583,9 @@ Public Class FavouritesPanel
     '
     '	Purpose: Add item to the tree view
     Private Sub AddItemToTree(ByRef ThisAitObject As AitObjects)
-        Dim ParentNode As New TreeNode
+        Dim ThisTreeNode As New TreeNode
 
-        With ParentNode
+        With ThisTreeNode
             .ImageIndex = ThisAitObject.ObjectType
             .SelectedImageIndex = ThisAitObject.ObjectType
             .Tag = ThisAitObject
@@ -607,14 +604,14 @@ Public Class FavouritesPanel
         ' A selected folder gets the item as its last child. A selected item gets the new one
         ' directly after it in the same folder.
         If ConnectedToNode.Parent Is Nothing Then
-            ConnectedToNode.Nodes.Add(ParentNode)
+            ConnectedToNode.Nodes.Add(ThisTreeNode)
         Else
-            ConnectedToNode.Parent.Nodes.Insert(ConnectedToNode.Index + 1, ParentNode)
+            ConnectedToNode.Parent.Nodes.Insert(ConnectedToNode.Index + 1, ThisTreeNode)
 
         End If
         ' Selecting the new node makes the next item of a batch follow it, so the batch keeps its
         ' typed order.
-        Me.treAitObjects.SelectedNode = ParentNode
+        Me.treAitObjects.SelectedNode = ThisTreeNode
     End Sub
 
     '-------------------------------------------------------------------------------
@@ -622,7 +619,7 @@ Public Class FavouritesPanel
     '
     '	Purpose: High level call for adding a folder to the list of Favourites
     Private Sub AddFolder(ByVal FolderName As String)
-        Dim ParentNode As TreeNode
+        Dim ThisTreeNode As TreeNode
         ' A new folder's ID is the highest existing folder ID plus one; with folders 1 and 3 the
         ' new folder gets 4.
         Dim LastID As Integer = 0
@@ -648,14 +645,14 @@ Public Class FavouritesPanel
         ThisAitObject.PrivateDescription = FolderName
         ThisAitObject.ObjectID = LastID
 
-        ParentNode = New TreeNode
-        With ParentNode
+        ThisTreeNode = New TreeNode
+        With ThisTreeNode
             .Tag = ThisAitObject
             .Text = ThisAitObject.NodeText
         End With
 
         If Me.treAitObjects.SelectedNode Is Nothing Then
-            Me.treAitObjects.Nodes.Add(ParentNode)
+            Me.treAitObjects.Nodes.Add(ThisTreeNode)
         Else
             ' Folders stay top-level. When an item is selected, the new folder goes after that
             ' item's folder.
@@ -663,9 +660,9 @@ Public Class FavouritesPanel
             If Not PreviousNode.Parent Is Nothing Then
                 PreviousNode = PreviousNode.Parent
             End If
-            Me.treAitObjects.Nodes.Insert(PreviousNode.Index + 1, ParentNode)
+            Me.treAitObjects.Nodes.Insert(PreviousNode.Index + 1, ThisTreeNode)
         End If
-        Me.treAitObjects.SelectedNode = ParentNode
+        Me.treAitObjects.SelectedNode = ThisTreeNode
         Me.treAitObjects.Focus()
         ' Opens the rename prompt on the new folder straight away. Cancelling or entering nothing
         ' keeps FolderName.
@@ -678,7 +675,7 @@ Public Class FavouritesPanel
     '
     '	Purpose: Remove object from tree
     Public Sub DeleteItem()
-        Dim BackupNode, ThisNode As TreeNode
+        Dim NewSelectedNode, ThisNode As TreeNode
         Me.ListHasBeenUpdated()
 
         Try
@@ -694,15 +691,15 @@ Public Class FavouritesPanel
                 End If
             End If
             Logs.WriteLogDebug(1, "Deleting: " & Me.treAitObjects.SelectedNode.Text)
-            BackupNode = Nothing
+            NewSelectedNode = Nothing
             If Not Me.treAitObjects.Nodes Is Nothing Then
                 ' The previous sibling is kept before Remove so the selection lands next to the
                 ' removed node.
-                BackupNode = Me.treAitObjects.SelectedNode.PrevNode
+                NewSelectedNode = Me.treAitObjects.SelectedNode.PrevNode
             End If
             Me.treAitObjects.SelectedNode.Remove()
-            If Not BackupNode Is Nothing Then
-                Me.treAitObjects.SelectedNode = BackupNode
+            If Not NewSelectedNode Is Nothing Then
+                Me.treAitObjects.SelectedNode = NewSelectedNode
             End If
             ' If all the items have been removed, then add the default folder
             If Me.treAitObjects.Nodes.Count < 1 Then
