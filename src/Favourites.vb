@@ -82,7 +82,7 @@ Public Module Favourites
     Public Function ExtractObjectss(ByVal objectService As ObjectCommon, ByVal variableService As Variable, ByRef EmbedObjectStrings As String, ByVal Silent As Boolean, ByVal InvalidObjects As List(Of String)) As List(Of AitObjects)
         Logs.WriteLogDebug(4, "In ExtractTopics")
         Dim ObjectListing As New List(Of AitObjects)
-        Dim TempString() As String
+        Dim ObjectStrings() As String
         Dim ThisObjectString As String
         Dim ErrorMessage As String
         Dim IsObject As Boolean
@@ -91,12 +91,12 @@ Public Module Favourites
 
             ' Entries are split on commas and trimmed, and each valid object code is looked up
             ' again here for its details.
-            TempString = Split(EmbedObjectStrings, ",")
+            ObjectStrings = Split(EmbedObjectStrings, ",")
             ' On return, EmbedObjectStrings holds only the valid object codes, comma-joined.
             ' Variables and rejected entries are left out, so "12, <Title>, x" gives "12".
             EmbedObjectStrings = ""
             Dim MyAitObject As AitObjects
-            For Each ThisObjectString In TempString
+            For Each ThisObjectString In ObjectStrings
                 ThisObjectString = Trim(ThisObjectString)
                 Logs.WriteLogDebug(3, "Processing object: " & ThisObjectString)
                 ErrorMessage = ""
@@ -153,25 +153,25 @@ Public Module Favourites
 
     Public Function IsValidCodeToToUseAsFavourite(ByVal objectService As ObjectCommon, ByVal variableService As Variable, ByRef ThisObjectString As String, ByRef IsObject As Boolean, ByRef ErrorMessage As String) As Boolean
         Logs.WriteLogDebug(4, "In IsValidTopicToEmbed: " & ThisObjectString & " - " & Mid(ThisObjectString, Len(ThisObjectString)))
-        Dim VariableValue As String
+        Dim VariableName As String
         Try
             IsValidCodeToToUseAsFavourite = True
             ' ThisObjectString is ByRef, so the caller sees the trimmed value.
             ThisObjectString = Trim(ThisObjectString)
             'if enclosed in <>, assume the object is a variable
             If Mid(ThisObjectString, 1, 1) = "<" And Mid(ThisObjectString, Len(ThisObjectString)) = ">" Then
-                ' Get the variable value
-                VariableValue = Mid(ThisObjectString, 2, Len(ThisObjectString) - 2)
+                ' Get the variable name
+                VariableName = Mid(ThisObjectString, 2, Len(ThisObjectString) - 2)
                 ' Only the variable's existence is checked; any lookup exception counts as an
                 ' unknown variable name.
                 Try
-                    Dim VariableVar As AuthorIT.API.Dto.Variable = variableService.GetByName(VariableValue)
+                    variableService.GetByName(VariableName)
                     IsObject = False
                     IsValidCodeToToUseAsFavourite = True
                 Catch ex As Exception
                     IsObject = False
                     IsValidCodeToToUseAsFavourite = False
-                    ErrorMessage = "ERROR: Invalid variable name: " & VariableValue
+                    ErrorMessage = "ERROR: Invalid variable name: " & VariableName
                 End Try
                 Exit Function
             Else

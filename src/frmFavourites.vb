@@ -39,7 +39,7 @@ Public Class frmFavourites
     ''' Load assigns a new Timer to this field. Because it is WithEvents, the Tick handler moves to
     ''' the new instance.
     ''' </summary>
-    Private WithEvents xTimer As New Timer
+    Private WithEvents ReauthenticateTimer As New Timer
 
     Private Sub frmFavourites_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Show window in top left corner of screen
@@ -52,13 +52,13 @@ Public Class frmFavourites
         ' AitAuth must exist before the timer starts, because Timer_Tick calls it without a check.
         AitAuth = New AuthoritAuthentication(context, authService, libraryAlias, Username, Password)
 
-        xTimer = New Timer()
+        ReauthenticateTimer = New Timer()
         ' 6000 ms: the session is checked for re-authentication every 6 seconds while the form
         ' exists, including while it is hidden.
-        xTimer.Interval = 6000
-        xTimer.Start()
-        Dim xIcons = New AitextrasObjectType
-        xIcons.SetupObjectIcons(ObjectIcons)
+        ReauthenticateTimer.Interval = 6000
+        ReauthenticateTimer.Start()
+        Dim aitObjectType = New AitextrasObjectType
+        aitObjectType.SetupObjectIcons(ObjectIcons)
 
         KeyPreview = True
 
@@ -112,7 +112,7 @@ Public Class frmFavourites
         End Try
     End Sub
 
-    Private Sub Timer_Tick() Handles xTimer.Tick
+    Private Sub Timer_Tick() Handles ReauthenticateTimer.Tick
         AitAuth.ReAuthenitcateIfNessary(response)
 
     End Sub
@@ -147,9 +147,7 @@ Public Class frmFavourites
 
                 If FavouritesLibraryData.Count > 0 Then
                     If FavouritesLibraryData.ContainsKey(LibraryName) Then
-                        Dim LibraryFavourites As New List(Of AitObjects)
-
-                        LibraryFavourites = FavouritesLibraryData(LibraryName)
+                        Dim LibraryFavourites As List(Of AitObjects) = FavouritesLibraryData(LibraryName)
                         If LibraryFavourites.Count > 0 Then
                             WriteLogDebug(1, "Found favourites for this library: " & LibraryFavourites.Count)
                             For Each ThisObject As AitObjects In LibraryFavourites
@@ -221,7 +219,6 @@ Public Class frmFavourites
 
 
             For Each objNode In treAitObjects.Nodes
-                TempObject = New AitObjects
                 ' This is the node's own tag object, so setting FolderOpen also changes the live
                 ' item in the tree.
                 TempObject = objNode.Tag
@@ -229,8 +226,7 @@ Public Class frmFavourites
                 WriteLogDebug(5, "Saving item..." & TempObject.Description)
                 SavedObjectList.Add(TempObject)
                 For Each subNode In objNode.Nodes
-                    Dim TempSubObject As New AitObjects
-                    TempSubObject = subNode.Tag
+                    Dim TempSubObject As AitObjects = subNode.Tag
                     ' The parent folder's ObjectID wins here. Any FolderID set while adding, or
                     ' left over after moving between folders, is overwritten. Example: an object
                     ' moved from folder 1 to the end of folder 3 is saved with FolderID 3.
@@ -325,10 +321,9 @@ Public Class frmFavourites
         End If
 
         Dim MissingTopicList As New List(Of String)
-        Dim ThisAitObject As aitextraspi_reuse.AitObjects
+        Dim ThisAitObject As AitObjects
         Dim strMissingTopic As String
         Dim PreviousFolderID As Integer = 1
-        Dim ThisNode As TreeNode
 
         If treAitObjects.Nodes.Count = 0 Then
             MsgBox("You must create at least one folder before adding a favourite.", MsgBoxStyle.OkOnly, APP_NAME)
@@ -349,7 +344,6 @@ Public Class frmFavourites
 
         For Each ThisAitObject In ObjectList
             ThisAitObject.FolderID = PreviousFolderID
-            ThisNode = New TreeNode
             WriteLogDebug(1, "Inserting in folder: " & ThisAitObject.FolderID)
             AddItemToTree(ThisAitObject)
         Next
@@ -618,9 +612,8 @@ Public Class frmFavourites
             If ThisItem.ObjectType = AitextrasObjectType.ObjectType.Folder Then
                 Return
             End If
-            Dim boolEmbed As Boolean = ThisItem.Action = "Embed"
             WriteLogDebug(2, "calling..")
-            InsertObjectIntoTopicText(_proxy, ThisItem.ObjectID, ThisItem.ObjectType, ThisItem.Description, boolEmbed)
+            InsertObjectIntoTopicText(_proxy, ThisItem.ObjectID, ThisItem.ObjectType, ThisItem.Description, ThisItem.Action = "Embed")
         Else
             WriteLogDebug(1, "No item selected.")
         End If
