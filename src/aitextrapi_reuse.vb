@@ -710,11 +710,11 @@ Public Class aitextrapi_reuse
     ''' Lists the id of every tref in document order, with repeats kept, as "12,34,12". The result
     ''' is empty when the topic has no tref or when an error occurs.
     ''' </summary>
-    Public Sub GoGetEmbeddedToipcs(ByVal topicService As Topic, ByRef ThisTopicObject As API.Dto.ObjectBrief, ByRef NewTopics As String)
+    Public Sub GoGetEmbeddedToipcs(ByVal topicService As Topic, ByRef ThisTopicObject As API.Dto.ObjectBrief, ByRef EmbeddedTopics As String)
         Dim TopicText As String
         Try
             TopicText = topicService.GetTopicTextXml(ThisTopicObject.ObjectId)
-            NewTopics = ""
+            EmbeddedTopics = ""
             WriteLogDebug(3, TopicText)
             Dim xDoc As New XmlDocument()
             Dim npMgr As XmlNamespaceManager = New XmlNamespaceManager(xDoc.NameTable)
@@ -728,14 +728,14 @@ Public Class aitextrapi_reuse
 
                     'Get Embedded Topic ID
                     Dim EmbeddedTopicID As Integer
-                    ' A non-numeric id throws. The Catch leaves NewTopics as the empty string set
-                    ' above, so the caller skips the assignment.
+                    ' A non-numeric id throws. The Catch leaves EmbeddedTopics as the empty string
+                    ' set above, so the caller skips the assignment.
                     EmbeddedTopicID = TopicNode.Attributes("id").Value
                     EmbeddedTopicsList.Add(EmbeddedTopicID)
                 Next
             End If
             ' An empty list joins to "". The caller treats "" as "nothing to assign".
-            NewTopics = String.Join(",", EmbeddedTopicsList)
+            EmbeddedTopics = String.Join(",", EmbeddedTopicsList)
         Catch ex As Exception
             MsgBox("Plugin error: " & ex.Message, MsgBoxStyle.Exclamation, sysvars.APP_NAME)
             WriteLogDebug(1, ex.Message)
@@ -781,14 +781,14 @@ Public Class aitextrapi_reuse
         For Each TopicBrief As API.Dto.ObjectBrief In oResults
             TopicText = topicService.GetTopicTextXml(TopicBrief.ObjectId)
             ProcessFiles.LoadXMLstring(TopicText, xDoc, npMgr)
-            Dim SearchText As String
+            Dim FoundTopicText As String
             ' This uses the candidate's whole text. A candidate with extra paragraphs therefore
             ' never matches a single paragraph.
-            SearchText = CleanText(xDoc.InnerText)
-            WriteLogDebug(3, "Found Topic Text: " & SearchText)
+            FoundTopicText = CleanText(xDoc.InnerText)
+            WriteLogDebug(3, "Found Topic Text: " & FoundTopicText)
             ' StrComp uses binary comparison by default. Case differences are already gone because
             ' CleanText upper-cases both sides.
-            If StrComp(SearchText, sSearchText) = 0 Then
+            If StrComp(FoundTopicText, sSearchText) = 0 Then
                 'Match
                 ExistingTopicID = TopicBrief.ObjectId
                 Exit For
@@ -1236,17 +1236,17 @@ Public Class aitextrapi_reuse
             WriteLogDebug(3, "Pattern String: " & PlaceholderRegexString)
             Dim Matches As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(TopicText, PlaceholderRegexString, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             WriteLogDebug(3, "Number of matches: " & Matches.Count)
-            Dim EmbeddedTopic As Integer
+            Dim EmbeddedTopicID As Integer
             For Each Match As System.Text.RegularExpressions.Match In Matches
                 ' Group 1 is converted to Integer. A non-numeric value such as "[[e:x]]" throws
                 ' here, and the Catch shows the error and leaves the whole topic unsaved.
-                EmbeddedTopic = Match.Groups(1).Value
-                WriteLogDebug(2, "    Embedded Topic: " & EmbeddedTopic)
+                EmbeddedTopicID = Match.Groups(1).Value
+                WriteLogDebug(2, "    Embedded Topic: " & EmbeddedTopicID)
                 ' The matched placeholder, in whatever case, is replaced everywhere in the text,
                 ' so "[[e:42]]" becomes <tref id="42" />. When the same placeholder appears more
                 ' than once, all its copies go on its first match, and later matches find nothing
                 ' left to replace.
-                TopicText = TopicText.Replace(Match.Value, "<tref id=""" & EmbeddedTopic & """ />")
+                TopicText = TopicText.Replace(Match.Value, "<tref id=""" & EmbeddedTopicID & """ />")
                 OldTopicHasEmbedTopic = True
 
             Next
@@ -1598,8 +1598,6 @@ Public Class aitextrapi_reuse
             ProgressForm.Refresh()
             ProgressForm.btnClose.Enabled = True
 
-            ProgressForm.btnClose.Enabled = True
-
         Catch ex As Exception
             MsgBox("Plugin error: " & ex.Message, MsgBoxStyle.Exclamation, sysvars.APP_NAME)
         Finally
@@ -1723,8 +1721,6 @@ Public Class aitextrapi_reuse
             ProgressForm.Refresh()
             ProgressForm.btnClose.Enabled = True
 
-            ProgressForm.btnClose.Enabled = True
-
         Catch ex As Exception
             MsgBox("Plugin error: " & ex.Message, MsgBoxStyle.Exclamation, sysvars.APP_NAME)
         Finally
@@ -1805,10 +1801,10 @@ Public Class aitextrapi_reuse
                         WriteLogDebug(1, "              " & HyperlinkURL)
                         Try
 
-                            Dim oTopicObjBrief As API.Dto.ObjectBrief
+                            Dim oHyperlinkObjBrief As API.Dto.ObjectBrief
                             Dim oHyperlink As Dto.Hyperlink
                             Dim ParentTopicsBrief As List(Of Dto.ObjectBrief)
-                            oTopicObjBrief = oObjectService.GetObjectBrief(HyperlinkID)
+                            oHyperlinkObjBrief = oObjectService.GetObjectBrief(HyperlinkID)
                             oHyperlink = oHyperlinkService.Get(HyperlinkID)
                             ' The hyperlink is changed only when it has exactly one parent. With
                             ' no parent or several parents it is logged and left unchanged.
@@ -1818,7 +1814,7 @@ Public Class aitextrapi_reuse
                                 ' The link and its web targets take the parent topic's description
                                 ' as their name.
                                 Dim NewLinkName As String = oObjectService.GetObjectBrief(ParentTopicsBrief(0).ObjectId).Description
-                                oTopicObjBrief.Description = NewLinkName
+                                oHyperlinkObjBrief.Description = NewLinkName
 
                                 Dim oHyperlinkWebTargets As List(Of Dto.HyperlinkWebTarget) = oHyperlink.WebTargets
                                 ' A link with no web targets is not saved, and its description is
@@ -1840,7 +1836,7 @@ Public Class aitextrapi_reuse
                                     Next
 
                                     oHyperlinkService.Update(oHyperlink)
-                                    oObjectService.UpdateObjectBrief(oTopicObjBrief)
+                                    oObjectService.UpdateObjectBrief(oHyperlinkObjBrief)
                                     ' The log line carries no timestamp, just status, a tab and
                                     ' the ID.
                                     WriteLogNoTime("Link Updated" & vbTab & HyperlinkID)
@@ -1865,8 +1861,6 @@ Public Class aitextrapi_reuse
 
             WriteLogDebug(1, "Finished.")
             ProgressForm.Refresh()
-            ProgressForm.btnClose.Enabled = True
-
             ProgressForm.btnClose.Enabled = True
 
         Catch ex As Exception
@@ -1977,8 +1971,8 @@ Public Class aitextrapi_reuse
             WriteLogDebug(1, "Starting Favourties...")
 
             'Get the current library name
-            Dim [lib] As Dto.LibraryInformation = oLibraryService.GetInformation()
-            WriteLogDebug(1, "Library Name: " & [lib].Name)
+            Dim LibraryInformation As Dto.LibraryInformation = oLibraryService.GetInformation()
+            WriteLogDebug(1, "Library Name: " & LibraryInformation.Name)
 
             ' Session data is refreshed on every click, because the form outlives each command.
             With FavouritesForm
@@ -1989,7 +1983,7 @@ Public Class aitextrapi_reuse
                 .Username = e.Username
                 .Password = e.Password
                 .IsTrial = ApplicationLicence.IsTrial
-                .LibraryName = [lib].Name
+                .LibraryName = LibraryInformation.Name
             End With
 
             ' Display the form.
