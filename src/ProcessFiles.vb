@@ -26,11 +26,8 @@ Module ProcessFiles
     End Sub
 
     Public Sub SaveXMLFile(ByVal oDoc As System.Xml.XmlDocument, ByVal strOutputFile As String)
-        Dim objXMLOutputFile As String
-
-        objXMLOutputFile = strOutputFile
         WriteLog("Outputting XML file...")
-        oDoc.Save(objXMLOutputFile)
+        oDoc.Save(strOutputFile)
         WriteLog("Output complete.")
     End Sub
 

@@ -13,7 +13,7 @@ Public Module ReUse
     ''' This is a one-element char array holding the comma, used as both the split and the join
     ''' delimiter.
     ''' </summary>
-    Public AUTO_EMBED_TOPICS_VAR_VALUE_DELIMITER() As Char = CType(",", Char())
+    Public AUTO_EMBED_TOPICS_VAR_VALUE_DELIMITER() As Char = {","c}
 
     '*********************************************************
     ' Topic Embed Processing

@@ -78,20 +78,20 @@ Module Styles
                 i = 1
 
                 For Each TextNode In TextNodes
-                    WriteLogDebug(12, "    TextNode.InnerText.ToString: " & TextNode.InnerText.ToString)
+                    WriteLogDebug(12, "    TextNode.InnerText.ToString: " & TextNode.InnerText)
                     ' An empty FindText matches every styled element. Comparison is against
                     ' InnerText, so text inside nested markup counts. CompareMethod.Text ignores
                     ' case.
                     If FindText <> "" Then
                         If ExactMatch = True Then
                             If MatchCase = True Then
-                                If StrComp(TextNode.InnerText.ToString, FindText, CompareMethod.Binary) = 0 Then
+                                If StrComp(TextNode.InnerText, FindText, CompareMethod.Binary) = 0 Then
                                     FoundText = True
                                 Else
                                     FoundText = False
                                 End If
                             Else
-                                If StrComp(TextNode.InnerText.ToString, FindText, CompareMethod.Text) = 0 Then
+                                If StrComp(TextNode.InnerText, FindText, CompareMethod.Text) = 0 Then
                                     FoundText = True
                                 Else
                                     FoundText = False
@@ -99,13 +99,13 @@ Module Styles
                             End If
                         Else
                             If MatchCase = True Then
-                                If InStr(TextNode.InnerText.ToString, FindText, CompareMethod.Binary) > 0 Then
+                                If InStr(TextNode.InnerText, FindText, CompareMethod.Binary) > 0 Then
                                     FoundText = True
                                 Else
                                     FoundText = False
                                 End If
                             Else
-                                If InStr(TextNode.InnerText.ToString, FindText, CompareMethod.Text) > 0 Then
+                                If InStr(TextNode.InnerText, FindText, CompareMethod.Text) > 0 Then
                                     FoundText = True
                                 Else
                                     FoundText = False
